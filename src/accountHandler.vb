@@ -1,0 +1,39 @@
+Public Class accountHandler
+
+    ''' <summary>
+    ''' Uses the stored password for usr and delegates to the overload below.
+    ''' </summary>
+    Public Sub showRaldatix(ByVal usr As String, ByRef gmn As TelviMex.hauptFrm)
+        showRaldatix(usr, pwdLib.getPwd(usr), gmn)
+    End Sub
+
+    Public Sub showRaldatix(ByVal usr As String, ByVal pwd As String, ByRef gmn As TelviMex.hauptFrm)
+        Try
+            Dim imapHandler As New imapHandler(raldatixMailHandler.getImapServerIp(usr))
+            Dim i As Object
+            gmn.emailListe.Columns.Add("Nr")
+            gmn.emailListe.Columns.Add("Datum")
+            gmn.emailListe.Columns.Add("Absender")
+            gmn.emailListe.Columns.Add("Betreff")
+            Dim mailCount As Integer = raldatixMailHandler.connectImapServer(usr, pwd, imapHandler)
+            ' Walks newest first over 26 message numbers: with 100 messages, i runs 100 down to
+            ' 75.
+            For i = mailCount To mailCount - 25 Step -1
+                Dim mHead As raldatixMailHandler.raldatixEmail = raldatixMailHandler.getMailHeader(imapHandler, i)
+                Dim listItem As New System.Windows.Forms.ListViewItem
+                listItem.Text = i
+                listItem.SubItems.Add(mHead.datum)
+                listItem.SubItems.Add(mHead.von)
+                listItem.SubItems.Add(mHead.betreff)
+                gmn.emailListe.Items.Add(listItem)
+            Next
+            raldatixMailHandler.disconnectImapServer(imapHandler)
+            ' Reached only if connecting and every header read succeed; any exception jumps past
+            ' it.
+            gmn.Show()
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+End Class

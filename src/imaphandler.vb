@@ -1,0 +1,123 @@
+Imports System.Net.Sockets
+Public Class imapHandler
+    Dim netHandle As netHandler
+    Dim anzMails As Integer = 0
+    Dim anzNeueMails As Integer = 0
+    Private aqm0 = "cmd"
+    Public status = 0
+
+    Sub New(ByVal mailSrv)
+        netHandle = New netHandler(mailSrv, 143)
+        status = netHandle.status
+    End Sub
+    Public Function nHandshake() As Boolean
+        Try
+            If isNotInStr(netHandle.recieve, "* OK") Then : Return False
+            Else
+                Return True
+            End If
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+    Public Function nlogin(ByVal usr As String, ByVal pwd As String) As Boolean
+        Try
+            If isNotInStr(netHandle.ask(aqm0 & " login " & usr & " " & pwd, aqm0 & ""), aqm0 & " OK LOGIN completed") Then
+                Return False
+            Else
+                Return True
+            End If
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+    Public Function nIdle() As Boolean
+        Try
+            netHandle.send(aqm0 & " IDLE")
+            netHandle.recieve()
+            If netHandle.recieve <> "" Then : Return True : Else : Return False : End If
+        Catch ex As Exception
+            Return False
+        End Try
+
+    End Function
+    Public Function nSelect(ByVal mailBoxName As String) As Boolean
+
+        Try
+            Dim tstr = netHandle.ask(aqm0 & " select " & mailBoxName, aqm0 & "")
+
+            If isNotInStr(tstr, "EXISTS") Then
+                Return False
+            End If
+            Try
+                Dim aInd = Int(InStr(UCase(tstr), "* ") + Len("* "))
+                Dim bInd = Int(InStr(UCase(tstr), " EXISTS"))
+                Me.anzMails = Int(Mid(tstr, aInd, bInd - aInd))
+
+                aInd = Int(InStr(UCase(tstr), "[UNSEEN ") + Len("[UNSEEN "))
+                bInd = Int(InStr(UCase(tstr), "]" & vbCr))
+                Try
+                    Me.anzNeueMails = Int(Mid(tstr, aInd, bInd - aInd))
+                Catch ex As Exception
+                    Me.anzNeueMails = 0
+                End Try
+                Return True
+            Catch ex As Exception
+                Me.anzMails = 0 : Me.anzNeueMails = 0
+                Return False
+            End Try
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+    Public Function nLogout() As Boolean
+        Try
+            netHandle.send(aqm0 & " logout")
+            netHandle.disconnect()
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    Public Function nFetch(ByVal nr As String, ByVal format As String) As String
+        Try
+            nFetch = netHandle.ask(aqm0 & " fetch " & nr & " " & format, aqm0 & "")
+
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+    Public Function getAnzahlEmails() As Integer
+        Return Me.anzMails
+    End Function
+    Public Function getAnzahlNeueEmails() As Integer
+        Return Me.anzNeueMails
+    End Function
+
+
+    Private Function isInStr(ByVal str As String, ByVal substr As String) As Boolean
+        Try
+            If InStr(UCase(str), UCase(substr)) > 0 Then : Return True : Else : Return False : End If
+        Catch ex As Exception
+            Return False
+        End Try
+
+    End Function
+    Private Function isNotInStr(ByVal str As String, ByVal substr As String) As Boolean
+        Try
+            If InStr(UCase(str), UCase(substr)) > 0 Then : Return False : Else : Return True : End If
+        Catch ex As Exception
+            Return True
+        End Try
+
+    End Function
+
+    Public Sub Close()
+        netHandle.disconnect()
+
+        Finalize()
+    End Sub
+
+
+End Class
