@@ -38,7 +38,7 @@ Public Class RaldatixMail
             Beep()
             Exit Sub
         End If
-        login.showRaldatix(usr.Text, hauptFrm)
+        login.showRaldatix(usr.Text, pwd.Text, hauptFrm)
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click

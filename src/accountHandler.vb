@@ -16,9 +16,9 @@ Public Class accountHandler
             gmn.emailListe.Columns.Add("Absender")
             gmn.emailListe.Columns.Add("Betreff")
             Dim mailCount As Integer = raldatixMailHandler.connectImapServer(usr, pwd, imapHandler)
-            ' Walks newest first over 26 message numbers: with 100 messages, i runs 100 down to
-            ' 75.
-            For i = mailCount To mailCount - 25 Step -1
+            ' Walks newest first over up to 26 message numbers, never below message 1: with 100
+            ' messages, i runs 100 down to 75.
+            For i = mailCount To Math.Max(1, mailCount - 25) Step -1
                 Dim mHead As raldatixMailHandler.raldatixEmail = raldatixMailHandler.getMailHeader(imapHandler, i)
                 Dim listItem As New System.Windows.Forms.ListViewItem
                 listItem.Text = i

@@ -1,4 +1,3 @@
-Imports System.String
 Imports System.IO
 Imports System.Convert
 Imports System.Text
@@ -75,7 +74,8 @@ Module raldatixMailHandler
             Dim mailheader As raldatixEmail = Nothing
 
             erg = erg.Replace(Chr(13), "°")
-            erg = erg.Replace(":", "°")
+            ' nur der erste Doppelpunkt einer Zeile trennt Name und Wert
+            erg = RegularExpressions.Regex.Replace(erg, "(^|°)([^°:]*):", "$1$2°")
 
             Dim tmp() As String = erg.Split("°")
 
