@@ -15,27 +15,32 @@ Public Class PosteingangTests
         Return server
     End Function
 
-    <Fact>
-    Public Sub AnmeldenListetDieNeuesten26Nachrichten()
-        Dim server = StarteServer("inbox.mbox")
+    ''' <summary>Logs in as the program does, against the stand-in serving mbox, and returns the main window.</summary>
+    Private Shared Function MeldeAn(ByVal mbox As String) As hauptFrm
+        Dim server = StarteServer(mbox)
         Try
             Dim haupt As New hauptFrm()
             Dim konto As New accountHandler()
             konto.showRaldatix(Adresse, Kennwort, haupt)
-
-            Dim zeilen = haupt.emailListe.Items
-            Assert.Equal(26, zeilen.Count)
-            Assert.Equal("30", zeilen(0).Text)
-            Assert.Equal("Wed, 16 Dec 2026 11:35:00 +0100", zeilen(0).SubItems(1).Text.Trim())
-            Assert.Equal("Anna Berger <anna.berger@mail.example>", zeilen(0).SubItems(2).Text.Trim())
-            Assert.Equal("Re: Treffen am Freitag", zeilen(0).SubItems(3).Text.Trim())
-            Assert.Equal("5", zeilen(25).Text)
-            Assert.Equal("Neue Telefonliste (5)", zeilen(25).SubItems(3).Text.Trim())
-            Assert.True(haupt.Visible)
-            haupt.Dispose()
+            Return haupt
         Finally
             server.Stop()
         End Try
+    End Function
+
+    <Fact>
+    Public Sub AnmeldenListetDieNeuesten26Nachrichten()
+        Dim haupt As hauptFrm = MeldeAn("inbox.mbox")
+        Dim zeilen = haupt.emailListe.Items
+        Assert.Equal(26, zeilen.Count)
+        Assert.Equal("30", zeilen(0).Text)
+        Assert.Equal("Wed, 16 Dec 2026 11:35:00 +0100", zeilen(0).SubItems(1).Text.Trim())
+        Assert.Equal("Anna Berger <anna.berger@mail.example>", zeilen(0).SubItems(2).Text.Trim())
+        Assert.Equal("Re: Treffen am Freitag", zeilen(0).SubItems(3).Text.Trim())
+        Assert.Equal("5", zeilen(25).Text)
+        Assert.Equal("Neue Telefonliste (5)", zeilen(25).SubItems(3).Text.Trim())
+        Assert.True(haupt.Visible)
+        haupt.Dispose()
     End Sub
 
     <Fact>
@@ -43,22 +48,18 @@ Public Class PosteingangTests
         Dim mbox As String = Path.GetTempFileName()
         File.WriteAllText(mbox, "From a@mail.example Mon Dec 14 10:00:00 2026" & vbLf & "Subject: eins" & vbLf & vbLf & "x" & vbLf &
                                 "From b@mail.example Tue Dec 15 10:00:00 2026" & vbLf & "Subject: zwei" & vbLf & vbLf & "y" & vbLf)
-        Dim server = StarteServer(mbox)
+        Dim haupt As hauptFrm
         Try
-            Dim haupt As New hauptFrm()
-            Dim konto As New accountHandler()
-            konto.showRaldatix(Adresse, Kennwort, haupt)
-
-            Dim zeilen = haupt.emailListe.Items
-            Assert.Equal(2, zeilen.Count)
-            Assert.Equal("2", zeilen(0).Text)
-            Assert.Equal("1", zeilen(1).Text)
-            Assert.Equal("eins", zeilen(1).SubItems(3).Text.Trim())
-            haupt.Dispose()
+            haupt = MeldeAn(mbox)
         Finally
-            server.Stop()
             File.Delete(mbox)
         End Try
+        Dim zeilen = haupt.emailListe.Items
+        Assert.Equal(2, zeilen.Count)
+        Assert.Equal("2", zeilen(0).Text)
+        Assert.Equal("1", zeilen(1).Text)
+        Assert.Equal("eins", zeilen(1).SubItems(3).Text.Trim())
+        haupt.Dispose()
     End Sub
 
     <Fact>
