@@ -145,9 +145,14 @@ Public Class netSocketHandler
     Function recieve() As String
         Try
             Dim aBuffer As Byte() = New Byte(socket.ReceiveBufferSize) {}
+            Dim Ergebnis As String = ""
+            Dim anzahl As Integer
+            ' liest, bis nichts mehr ansteht oder die Gegenseite schließt
             Do
-                socket.Receive(aBuffer)
-            Loop
+                anzahl = socket.Receive(aBuffer)
+                Ergebnis &= System.Text.ASCIIEncoding.ASCII.GetString(aBuffer, 0, anzahl)
+            Loop Until anzahl = 0 OrElse socket.Available = 0
+            Return Ergebnis
 
         Catch ex As Exception
             Return ""
@@ -156,8 +161,13 @@ Public Class netSocketHandler
     Function recieve(ByVal abbruchStr) As String
         Try
             Dim aBuffer As Byte() = New Byte(socket.ReceiveBufferSize) {}
-            socket.Receive(aBuffer)
-            Dim Ergebnis As String = System.Text.ASCIIEncoding.ASCII.GetString(aBuffer)
+            Dim Ergebnis As String = ""
+            Dim anzahl As Integer
+            ' liest, bis abbruchStr angekommen ist oder die Gegenseite schließt
+            Do
+                anzahl = socket.Receive(aBuffer)
+                Ergebnis &= System.Text.ASCIIEncoding.ASCII.GetString(aBuffer, 0, anzahl)
+            Loop Until anzahl = 0 OrElse InStr(Ergebnis, abbruchStr) > 0
             Return Ergebnis
         Catch ex As Exception
             Return ""
@@ -177,6 +187,7 @@ Public Class netSocketHandler
     End Sub
     Sub disconnect()
         socket.Disconnect(False)
+        socket.Close()
 
     End Sub
 

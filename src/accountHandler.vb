@@ -11,11 +11,14 @@ Public Class accountHandler
         Try
             Dim imapHandler As New imapHandler(raldatixMailHandler.getImapServerIp(usr))
             Dim i As Object
+            gmn.emailListe.Clear()
             gmn.emailListe.Columns.Add("Nr")
             gmn.emailListe.Columns.Add("Datum")
             gmn.emailListe.Columns.Add("Absender")
             gmn.emailListe.Columns.Add("Betreff")
             Dim mailCount As Integer = raldatixMailHandler.connectImapServer(usr, pwd, imapHandler)
+            ' -1: connectImapServer hat den Fehler schon gemeldet und abgemeldet
+            If mailCount = -1 Then Exit Sub
             ' Walks newest first over up to 26 message numbers, never below message 1: with 100
             ' messages, i runs 100 down to 75.
             For i = mailCount To Math.Max(1, mailCount - 25) Step -1
@@ -32,7 +35,7 @@ Public Class accountHandler
             ' it.
             gmn.Show()
         Catch ex As Exception
-
+            MsgBox("Fehler bei der Anmeldung: " & ex.Message, vbInformation)
         End Try
     End Sub
 

@@ -22,7 +22,7 @@ Public Class imapHandler
     End Function
     Public Function nlogin(ByVal usr As String, ByVal pwd As String) As Boolean
         Try
-            If isNotInStr(netHandle.ask(aqm0 & " login " & usr & " " & pwd, aqm0 & ""), aqm0 & " OK LOGIN completed") Then
+            If isNotInStr(netHandle.ask(aqm0 & " login " & imapString(usr) & " " & imapString(pwd), aqm0 & ""), aqm0 & " OK") Then
                 Return False
             Else
                 Return True
@@ -50,12 +50,12 @@ Public Class imapHandler
                 Return False
             End If
             Try
-                Dim aInd = Int(InStr(UCase(tstr), "* ") + Len("* "))
+                Dim aInd = Int(InStrRev(UCase(tstr), "* ", InStr(UCase(tstr), " EXISTS")) + Len("* "))
                 Dim bInd = Int(InStr(UCase(tstr), " EXISTS"))
                 Me.anzMails = Int(Mid(tstr, aInd, bInd - aInd))
 
                 aInd = Int(InStr(UCase(tstr), "[UNSEEN ") + Len("[UNSEEN "))
-                bInd = Int(InStr(UCase(tstr), "]" & vbCr))
+                bInd = Int(InStr(aInd, UCase(tstr), "]"))
                 Try
                     Me.anzNeueMails = Int(Mid(tstr, aInd, bInd - aInd))
                 Catch ex As Exception
@@ -95,6 +95,11 @@ Public Class imapHandler
         Return Me.anzNeueMails
     End Function
 
+
+    ' IMAP quoted string: Leerzeichen, " und \ bleiben Teil des Arguments
+    Private Function imapString(ByVal str As String) As String
+        Return """" & str.Replace("\", "\\").Replace("""", "\""") & """"
+    End Function
 
     Private Function isInStr(ByVal str As String, ByVal substr As String) As Boolean
         Try

@@ -105,11 +105,13 @@ Module raldatixMailHandler
 
             Dim erglist As List(Of raldatixEmail) = New List(Of raldatixEmail)
 
-            Dim tmp() As String = erg.Split("F")
+            ' je Nachricht eine Antwort "* n FETCH (...)"; das Stück vor der ersten ist leer
+            Dim tmp() As String = RegularExpressions.Regex.Split(erg, "(?:^|\r)\* \d+ FETCH ")
 
-            For Each tmp2 In tmp
+            For Each tmp2 In tmp.Skip(1)
+                mailheader = Nothing
                 tmp2 = tmp2.Replace(Chr(13), "°")
-                tmp2 = tmp2.Replace(":", "°")
+                tmp2 = RegularExpressions.Regex.Replace(tmp2, "(^|°)([^°:]*):", "$1$2°")
 
                 Dim tmp3() As String = tmp2.Split("°")
 
@@ -176,7 +178,7 @@ Module raldatixMailHandler
 
             Dim tmp3 As New List(Of Object)
 
-            For tmp2 = 0 To erg.Length
+            For tmp2 = 0 To erg.Length - 1
                 a = erg.Substring(tmp2, 1)
                 If a = "(" Then
                     tmp3.Add(q(tmp))
@@ -214,7 +216,8 @@ Module raldatixMailHandler
                 Dim bytBuffer() As Byte
                 bytBuffer = File.ReadAllBytes(pfad)
                 datei = Convert.ToBase64String(bytBuffer)
-                For i = 0 To datei.Length Step 65
+                ' jede Einfügung verlängert den Text um zwei Zeichen: alle 63 Zeichen ein Umbruch
+                For i = 0 To ((datei.Length - 1) \ 63) * 65 Step 65
                     datei = datei.Insert(i, vbNewLine)
                 Next
 
@@ -270,7 +273,7 @@ Module raldatixMailHandler
                         Next
                         smtp.send("Cc: " & kopie)
 
-                        email.datum = Date.Now.ToString
+                        email.datum = Date.UtcNow.ToString("ddd, dd MMM yyyy HH:mm:ss '+0000'", Globalization.CultureInfo.InvariantCulture)
                         smtp.send("Date: " & email.datum)
 
                         smtp.send("Subject: " & email.betreff)
@@ -295,7 +298,8 @@ Module raldatixMailHandler
 
                         smtp.send("")
 
-                        smtp.send(email.inhalt)
+                        ' Zeilen, die mit einem Punkt beginnen, bekommen einen zweiten (Ende der Daten ist ".")
+                        smtp.send(RegularExpressions.Regex.Replace(email.inhalt, "(?m)^\.", ".."))
 
                         For Each anh As raldatixEmailAnhang In email.anhänge
                             smtp.send("")

@@ -5,7 +5,7 @@ Imports Xunit
 
 Public Class PosteingangTests
     Private Const Adresse As String = "kunde@mailanbieter.example"
-    Private Const Kennwort As String = "geheim"
+    Private Const Kennwort As String = "mein ""geheimes"" Kennwort"
 
     ''' <summary>Starts the IMAP stand-in on 127.0.0.1:143, where imap.strato.de points.</summary>
     Private Shared Function StarteServer(ByVal mbox As String) As ImapServer.ImapServer
@@ -60,6 +60,54 @@ Public Class PosteingangTests
         Assert.Equal("1", zeilen(1).Text)
         Assert.Equal("eins", zeilen(1).SubItems(3).Text.Trim())
         haupt.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub BereichsabrufTrenntDieNachrichten()
+        Dim mbox As String = Path.GetTempFileName()
+        File.WriteAllText(mbox, "From a@mail.example Mon Dec 14 10:00:00 2026" & vbLf & "From: Anna <a@mail.example>" & vbLf & "Subject: Termin: Montag" & vbLf & vbLf & "x" & vbLf &
+                                "From b@mail.example Tue Dec 15 10:00:00 2026" & vbLf & "Subject: zwei" & vbLf & vbLf & "y" & vbLf)
+        Dim server = StarteServer(mbox)
+        Try
+            Dim imap As New imapHandler("127.0.0.1")
+            Assert.True(imap.nHandshake() AndAlso imap.nlogin(Adresse, Kennwort) AndAlso imap.nSelect("inbox"))
+            Dim köpfe = raldatixMailHandler.getMailHeader(imap, 1, 2)
+            imap.nLogout()
+            Assert.Equal(2, köpfe.Count)
+            Assert.Equal("Anna <a@mail.example>", köpfe(0).von.Trim())
+            Assert.Equal("Termin: Montag", köpfe(0).betreff.Trim())
+            Assert.Null(köpfe(1).von)
+            Assert.Equal("zwei", köpfe(1).betreff.Trim())
+        Finally
+            server.Stop()
+            File.Delete(mbox)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SocketHandlerLiestGenauDieAntwort()
+        Dim server = StarteServer("inbox.mbox")
+        Try
+            Dim sock As New netSocketHandler("127.0.0.1", 143)
+            Assert.Equal("* OK IMAP4rev1 Stand-in bereit" & vbCrLf, sock.recieve(vbLf))
+            Dim antwort = Tasks.Task.Run(Function() sock.ask("a LOGOUT"))
+            Assert.True(antwort.Wait(5000))
+            Assert.StartsWith("* BYE", antwort.Result)
+            sock.disconnect()
+        Finally
+            server.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnhangHatKurzeZeilenUndAlleDaten()
+        Dim pfad As String = Path.GetTempFileName()
+        Dim daten(9999) As Byte
+        File.WriteAllBytes(pfad, daten)
+        Dim anhang = raldatixMailHandler.attachFile(pfad)
+        File.Delete(pfad)
+        Assert.All(Split(anhang.base64, vbNewLine), Sub(zeile) Assert.InRange(zeile.Length, 0, 76))
+        Assert.Equal(daten, Convert.FromBase64String(anhang.base64))
     End Sub
 
     <Fact>

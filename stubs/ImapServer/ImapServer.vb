@@ -1,6 +1,6 @@
 ' Stand-in for the account's IMAP server, which can't be had here: a small IMAP4 server on
 ' 127.0.0.1 for one account and one mailbox file in mbox form. It answers LOGIN, SELECT,
-' FETCH n RFC822.HEADER and LOGOUT, with the count and the headers read from the file.
+' FETCH n or n:m RFC822.HEADER and LOGOUT, with the count and the headers read from the file.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -65,14 +65,16 @@ Public Class ImapServer
         Do
             Dim zeile As String = reader.ReadLine()
             If zeile Is Nothing Then Return
-            Dim teile() As String = zeile.Split(" "c)
+            ' Argumente sind Atome oder "quoted strings" mit \" und \\
+            Dim teile() As String = RegularExpressions.Regex.Matches(zeile, """((?:\\.|[^""\\])*)""|\S+").Cast(Of RegularExpressions.Match)().
+                Select(Function(m) If(m.Groups(1).Success, RegularExpressions.Regex.Replace(m.Groups(1).Value, "\\(.)", "$1"), m.Value)).ToArray()
             Dim tag As String = teile(0)
             Dim befehl As String = If(teile.Length > 1, teile(1).ToUpperInvariant(), "")
-            Dim nr As Integer
+            Dim von, bis As Integer
             Select Case befehl
                 Case "LOGIN"
                     angemeldet = teile.Length = 4 AndAlso teile(2) = adresse AndAlso teile(3) = kennwort
-                    writer.WriteLine(tag & If(angemeldet, " OK LOGIN completed", " NO LOGIN failed"))
+                    writer.WriteLine(tag & If(angemeldet, " OK angemeldet", " NO LOGIN failed"))
                 Case "SELECT"
                     If Not angemeldet Then
                         writer.WriteLine(tag & " NO not logged in")
@@ -80,6 +82,7 @@ Public Class ImapServer
                         writer.WriteLine(tag & " NO no such mailbox")
                     Else
                         köpfe = LeseKöpfe()
+                        writer.WriteLine("* FLAGS (\Answered \Flagged \Deleted \Seen \Draft)")
                         writer.WriteLine("* " & köpfe.Count & " EXISTS")
                         writer.WriteLine(tag & " OK [READ-WRITE] SELECT completed")
                     End If
@@ -87,13 +90,16 @@ Public Class ImapServer
                     If köpfe Is Nothing Then
                         writer.WriteLine(tag & " NO no mailbox selected")
                     ElseIf teile.Length <> 4 OrElse teile(3).ToUpperInvariant() <> "RFC822.HEADER" OrElse
-                           Not Integer.TryParse(teile(2), nr) OrElse nr < 1 OrElse nr > köpfe.Count Then
+                           Not Integer.TryParse(teile(2).Split(":"c).First(), von) OrElse Not Integer.TryParse(teile(2).Split(":"c).Last(), bis) OrElse
+                           von < 1 OrElse bis < von OrElse bis > köpfe.Count Then
                         writer.WriteLine(tag & " BAD invalid FETCH")
                     Else
-                        Dim kopf As String = köpfe(nr - 1)
-                        writer.WriteLine("* " & nr & " FETCH (RFC822.HEADER {" & Encoding.UTF8.GetByteCount(kopf) & "}")
-                        writer.Write(kopf)
-                        writer.WriteLine(")")
+                        For nr As Integer = von To bis
+                            Dim kopf As String = köpfe(nr - 1)
+                            writer.WriteLine("* " & nr & " FETCH (RFC822.HEADER {" & Encoding.UTF8.GetByteCount(kopf) & "}")
+                            writer.Write(kopf)
+                            writer.WriteLine(")")
+                        Next
                         writer.WriteLine(tag & " OK FETCH completed")
                     End If
                 Case "LOGOUT"
