@@ -50,8 +50,8 @@ Public Class imapHandler
                 Return False
             End If
             Try
-                Dim aInd = Int(InStrRev(UCase(tstr), "* ", InStr(UCase(tstr), " EXISTS")) + Len("* "))
                 Dim bInd = Int(InStr(UCase(tstr), " EXISTS"))
+                Dim aInd = Int(InStrRev(UCase(tstr), "* ", bInd) + Len("* "))
                 Me.anzMails = Int(Mid(tstr, aInd, bInd - aInd))
 
                 aInd = Int(InStr(UCase(tstr), "[UNSEEN ") + Len("[UNSEEN "))
