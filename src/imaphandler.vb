@@ -3,7 +3,7 @@ Public Class imapHandler
     Dim netHandle As netHandler
     Dim anzMails As Integer = 0
     Dim anzNeueMails As Integer = 0
-    Private aqm0 = "cmd"
+    Private tag = "cmd"
     Public status = 0
 
     Sub New(ByVal mailSrv)
@@ -22,7 +22,7 @@ Public Class imapHandler
     End Function
     Public Function nlogin(ByVal usr As String, ByVal pwd As String) As Boolean
         Try
-            If isNotInStr(netHandle.ask(aqm0 & " login " & imapString(usr) & " " & imapString(pwd), aqm0 & ""), aqm0 & " OK") Then
+            If isNotInStr(netHandle.ask(tag & " login " & imapString(usr) & " " & imapString(pwd), tag), tag & " OK") Then
                 Return False
             Else
                 Return True
@@ -33,7 +33,7 @@ Public Class imapHandler
     End Function
     Public Function nIdle() As Boolean
         Try
-            netHandle.send(aqm0 & " IDLE")
+            netHandle.send(tag & " IDLE")
             netHandle.recieve()
             If netHandle.recieve <> "" Then : Return True : Else : Return False : End If
         Catch ex As Exception
@@ -44,7 +44,7 @@ Public Class imapHandler
     Public Function nSelect(ByVal mailBoxName As String) As Boolean
 
         Try
-            Dim tstr = netHandle.ask(aqm0 & " select " & mailBoxName, aqm0 & "")
+            Dim tstr = netHandle.ask(tag & " select " & mailBoxName, tag)
 
             If isNotInStr(tstr, "EXISTS") Then
                 Return False
@@ -72,7 +72,7 @@ Public Class imapHandler
     End Function
     Public Function nLogout() As Boolean
         Try
-            netHandle.send(aqm0 & " logout")
+            netHandle.send(tag & " logout")
             netHandle.disconnect()
             Return True
         Catch ex As Exception
@@ -82,7 +82,7 @@ Public Class imapHandler
 
     Public Function nFetch(ByVal nr As String, ByVal format As String) As String
         Try
-            nFetch = netHandle.ask(aqm0 & " fetch " & nr & " " & format, aqm0 & "")
+            nFetch = netHandle.ask(tag & " fetch " & nr & " " & format, tag)
 
         Catch ex As Exception
             Return Nothing
