@@ -20,7 +20,7 @@ Public Class imapHandler
             Return False
         End Try
     End Function
-    Public Function nlogin(ByVal usr As String, ByVal pwd As String) As Boolean
+    Public Function nLogin(ByVal usr As String, ByVal pwd As String) As Boolean
         Try
             If isNotInStr(netHandle.ask(tag & " login " & imapString(usr) & " " & imapString(pwd), tag), tag & " OK") Then
                 Return False

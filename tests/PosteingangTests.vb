@@ -70,7 +70,7 @@ Public Class PosteingangTests
         Dim server = StarteServer(mbox)
         Try
             Dim imap As New imapHandler("127.0.0.1")
-            Assert.True(imap.nHandshake() AndAlso imap.nlogin(Adresse, Kennwort) AndAlso imap.nSelect("inbox"))
+            Assert.True(imap.nHandshake() AndAlso imap.nLogin(Adresse, Kennwort) AndAlso imap.nSelect("inbox"))
             Dim köpfe = raldatixMailHandler.getMailHeader(imap, 1, 2)
             imap.nLogout()
             Assert.Equal(2, köpfe.Count)
@@ -119,7 +119,7 @@ Public Class PosteingangTests
         Try
             Dim imap As New imapHandler("127.0.0.1")
             Assert.True(imap.nHandshake())
-            Assert.False(imap.nlogin(Adresse, "falsch"))
+            Assert.False(imap.nLogin(Adresse, "falsch"))
             imap.nLogout()
         Finally
             server.Stop()
