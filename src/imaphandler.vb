@@ -50,12 +50,12 @@ Public Class imapHandler
                 Return False
             End If
             Try
-                Dim bInd = Int(InStr(UCase(tstr), " EXISTS"))
-                Dim aInd = Int(InStrRev(UCase(tstr), "* ", bInd) + Len("* "))
+                Dim bInd = InStr(UCase(tstr), " EXISTS")
+                Dim aInd = InStrRev(UCase(tstr), "* ", bInd) + Len("* ")
                 Me.anzMails = Int(Mid(tstr, aInd, bInd - aInd))
 
-                aInd = Int(InStr(UCase(tstr), "[UNSEEN ") + Len("[UNSEEN "))
-                bInd = Int(InStr(aInd, UCase(tstr), "]"))
+                aInd = InStr(UCase(tstr), "[UNSEEN ") + Len("[UNSEEN ")
+                bInd = InStr(aInd, UCase(tstr), "]")
                 Try
                     Me.anzNeueMails = Int(Mid(tstr, aInd, bInd - aInd))
                 Catch ex As Exception
