@@ -35,8 +35,7 @@ Public Class netHandler
     Public Function ask(ByVal sendStr As String) As String
         Try
             send(sendStr)
-            Dim erg = recieve()
-            Return (erg)
+            Return recieve()
         Catch ex As Exception
             Return ""
         End Try
@@ -44,8 +43,7 @@ Public Class netHandler
     Public Function ask(ByVal sendStr As String, ByVal stopLabel As String) As String
         Try
             send(sendStr)
-            Dim erg = recieve(stopLabel)
-            Return (erg)
+            Return recieve(stopLabel)
         Catch ex As Exception
             Return ""
         End Try
@@ -59,9 +57,7 @@ Public Class netHandler
     End Sub
     Public Function recieve() As String
         Try
-            Dim readstr As String = ""
-            readstr = streamReader.ReadLine()
-            Return readstr
+            Return streamReader.ReadLine()
         Catch ex As Exception
             Return ""
         End Try
@@ -129,15 +125,13 @@ Public Class netSocketHandler
     Function ask(ByVal sendStr As String) As String
         Try
             send(sendStr)
-            Dim erg = recieve()
-            Return (erg)
+            Return recieve()
         Catch ex As Exception
             Return ""
         End Try
     End Function
     Sub send(ByVal sendStr As String)
         Try
-            Dim tstr As Byte() = New Byte(socket.ReceiveBufferSize) {}
             socket.Send(System.Text.ASCIIEncoding.ASCII.GetBytes(sendStr & System.Environment.NewLine))
         Catch ex As Exception
         End Try
