@@ -116,11 +116,9 @@ Module raldatixMailHandler
                 Dim tmp3() As String = tmp2.Split("°")
 
                 Dim a As Integer
-                Dim b As Object
 
                 For a = 0 To tmp3.Length - 1
-                    b = tmp3(a).ToUpper
-                    Select Case b
+                    Select Case tmp3(a).ToUpper
                         Case "SUBJECT"
                             mailheader.betreff = tmp3(a + 1)
                         Case "FROM"
@@ -210,7 +208,6 @@ Module raldatixMailHandler
             Dim anhang As raldatixEmailAnhang = Nothing
             If System.IO.File.Exists(pfad) = True Then
                 Dim datei As String
-                Dim tmp() As String = Split(pfad, "\")
                 anhang.dateiname = Path.GetFileName(pfad)
 
                 Dim bytBuffer() As Byte
@@ -338,11 +335,8 @@ Module raldatixMailHandler
         Dim email As raldatixEmail = Nothing
 
         email.von = von
-        email.an = New List(Of String)
         email.an = an
-        email.kopie = New List(Of String)
         email.kopie = kopie
-        email.blindkopie = New List(Of String)
         email.blindkopie = blindkopie
         email.antwortan = antwortan
         email.betreff = betreff
@@ -358,16 +352,12 @@ Module raldatixMailHandler
         Dim email As raldatixEmail = Nothing
 
         email.von = von
-        email.an = New List(Of String)
         email.an = an
-        email.kopie = New List(Of String)
         email.kopie = kopie
-        email.blindkopie = New List(Of String)
         email.blindkopie = blindkopie
         email.antwortan = antwortan
         email.betreff = betreff
         email.inhalt = inhalt
-        email.anhänge = New List(Of raldatixEmailAnhang)
         email.anhänge = anhänge
 
         Return sendMail(usr, pwd, email)
