@@ -26,7 +26,7 @@ Module raldatixMailHandler
             Case "mailanbieter.example"
                 Return "imap.strato.de"
             Case Else
-                Return InputBox("Für eine Emailadresse mit dem Hostnamen " & kennung & " existiert keine IMAP4 Information." & Chr(13) & "Bitte geben Sie den Namen ihres Imap4 Servers ein (Diese Information bekommen Sie von Ihrem Emailanbieter", "RaldatixMail Konfiguration", "imap.strato.de")
+                Return InputBox("Für eine Emailadresse mit dem Hostnamen " & kennung & " existiert keine IMAP4 Information." & vbCr & "Bitte geben Sie den Namen ihres Imap4 Servers ein (Diese Information bekommen Sie von Ihrem Emailanbieter", "RaldatixMail Konfiguration", "imap.strato.de")
         End Select
     End Function
     Private Function getPOP3ServerIp(ByVal usr) As String
@@ -73,7 +73,7 @@ Module raldatixMailHandler
 
             Dim mailheader As raldatixEmail = Nothing
 
-            erg = erg.Replace(Chr(13), "°")
+            erg = erg.Replace(vbCr, "°")
             ' nur der erste Doppelpunkt einer Zeile trennt Name und Wert
             erg = RegularExpressions.Regex.Replace(erg, "(^|°)([^°:]*):", "$1$2°")
 
@@ -110,7 +110,7 @@ Module raldatixMailHandler
 
             For Each tmp2 In tmp.Skip(1)
                 mailheader = Nothing
-                tmp2 = tmp2.Replace(Chr(13), "°")
+                tmp2 = tmp2.Replace(vbCr, "°")
                 tmp2 = RegularExpressions.Regex.Replace(tmp2, "(^|°)([^°:]*):", "$1$2°")
 
                 Dim tmp3() As String = tmp2.Split("°")
@@ -148,7 +148,7 @@ Module raldatixMailHandler
             'suche Anfang
             tmp2 = upperstring.IndexOf("SUBJECT:") + Len("SUBJECT:")
             'suche die Länge
-            tmp1 = upperstring.IndexOf(Chr(13), tmp2) - tmp2
+            tmp1 = upperstring.IndexOf(ControlChars.Cr, tmp2) - tmp2
             'Subjekt ausschneiden und speichern
             mailheader.betreff = erg.Substring(tmp2, tmp1)
 
@@ -277,7 +277,7 @@ Module raldatixMailHandler
 
                         smtp.send("MIME-Version: 1.0")
                         smtp.send("Content-Type: multipart/mixed;")
-                        smtp.send(vbTab & "boundary=" & Chr(34) & "----=_NaechsterTeil_" & Replace(email.datum, " ", "_") & Chr(34))
+                        smtp.send(vbTab & "boundary=" & ControlChars.Quote & "----=_NaechsterTeil_" & Replace(email.datum, " ", "_") & ControlChars.Quote)
 
                         smtp.send("X-Priority: 3")
                         smtp.send("X-MSMail-Priority: Normal")
@@ -289,7 +289,7 @@ Module raldatixMailHandler
                         smtp.send("----=_NaechsterTeil_" & Replace(email.datum, " ", "_"))
                         smtp.send("Content-Type: text/plain;")
                         smtp.send(vbTab & "format=flowed;")
-                        smtp.send(vbTab & "charset=" & Chr(34) & "iso-8859-1" & Chr(34) & ";")
+                        smtp.send(vbTab & "charset=" & ControlChars.Quote & "iso-8859-1" & ControlChars.Quote & ";")
                         smtp.send(vbTab & "reply-type=original")
                         smtp.send("Content-Transfer-Encoding: 8bit")
 
@@ -302,10 +302,10 @@ Module raldatixMailHandler
                             smtp.send("")
                             smtp.send("----=_NaechsterTeil_" & Replace(email.datum, " ", "_"))
                             smtp.send("Content-Type: application/pdf;")
-                            smtp.send(vbTab & "name=" & Chr(34) & anh.dateiname & Chr(34))
+                            smtp.send(vbTab & "name=" & ControlChars.Quote & anh.dateiname & ControlChars.Quote)
                             smtp.send("Content-Transfer-Encoding: base64")
                             smtp.send("Content-Disposition: attachment;")
-                            smtp.send(vbTab & "filename=" & Chr(34) & anh.dateiname & Chr(34))
+                            smtp.send(vbTab & "filename=" & ControlChars.Quote & anh.dateiname & ControlChars.Quote)
                             smtp.send("")
                             smtp.send(anh.base64)
                         Next
